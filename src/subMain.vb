@@ -27,20 +27,16 @@ Module subMain
             If comArg.Length = 2 Then       'shutdown
                 Dim frmSTWin As New frmShutdownPopWindow(comArg(0), CShort(comArg(1)))
                 frmSTWin.Show()
-                With Application
-                    ' Run without a form returns only when the popup calls Application.Exit; End
-                    ' in the popup stops the process directly.
-                    .Run()
-                End With
+                ' Run without a form returns only when the popup calls Application.Exit; End
+                ' in the popup stops the process directly.
+                Application.Run()
             Else
                 Select Case comArg(0).ToLower
                     Case "reminder"
                         Application.DoEvents()
                         Dim frmRemindWin As New frmReminderPopWindow
                         frmRemindWin.Show()                       'PopWin定义了下部的初始位置和最上
-                        With Application
-                            .Run()
-                        End With
+                        Application.Run()
                     ' Other types act at once with no popup; unknown words do nothing.
                     Case Else
                         Select Case comArg(0).ToLower
